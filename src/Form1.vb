@@ -15,6 +15,7 @@ Public Class Form1
     Private DataSet11 As New DataSet
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         DataSet11.ReadXml("pub.xml")
+        ActiveControl = txtFind
     End Sub
 
     Private Sub btnFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFind.Click
