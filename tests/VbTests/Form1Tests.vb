@@ -44,7 +44,7 @@ Public Class Form1Tests
     End Function
 
     <Fact>
-    Public Sub StartsWithTheFocusInTheSearchBox()
+    Public Sub StartLoadsPubXmlAndTakesTheFirstClick()
         ' Under Mono, leaving DataGrid1 before its first DataSource threw.
         form.Controls("btnFind").Focus()
         Assert.Equal(4, Search("").Count)
