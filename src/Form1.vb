@@ -19,11 +19,12 @@ Public Class Form1
     End Sub
 
     Private Sub btnFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFind.Click
-        ' Doubling single quotes keeps an apostrophe in the name from ending the filter literal;
+        ' Doubling single quotes keeps an apostrophe in the name from ending the filter literal,
+        ' and brackets around * % [ ] make them plain characters, not a pattern;
         ' empty input yields Like '%', matching every row.
         Dim dataView As New DataView(
             DataSet11.Tables("publishers"),
-            "pub_name Like '" & Replace(Trim(txtFind.Text), "'", "''") & "%'",
+            "pub_name Like '" & Replace(System.Text.RegularExpressions.Regex.Replace(Trim(txtFind.Text), "[*%[\]]", "[$0]"), "'", "''") & "%'",
             "pub_name",
             DataViewRowState.CurrentRows)
         Dim view As DataView = dataView

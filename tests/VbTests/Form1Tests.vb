@@ -55,6 +55,7 @@ Public Class Form1Tests
         Assert.Equal({"Brave New Books", "New Age Press", "O'Reilly Japan", "技術評論社"}, Search(""))
         Assert.Equal({"New Age Press"}, Search(" New "))
         Assert.Equal({"O'Reilly Japan"}, Search("O'"))
+        Assert.Empty(Search("New*Age [Press"))
     End Sub
 
     <Fact>
