@@ -6,5 +6,6 @@ namespace WindowsApplication1 {
         private System.Data.DataSet DataSet11;
         private System.Data.DataRelation pub_id_Rel;
         private int currentRow;
+        private System.Data.DataRow currentPub;
     }
 }

@@ -135,6 +135,7 @@ namespace WindowsApplication1 {
         //DataGridにセットする
         DataGrid1.CurrentCellChanged += new EventHandler(Grid_CurrentCellChanged);
         DataGrid1.DataSource = DataSet11.Tables["publishers"];
+        DataSet11.Tables["publishers"].DefaultView.ListChanged += new ListChangedEventHandler(Grid_CurrentCellChanged);
         DataGrid2_Disp(0);
         }
         //'生成された子供Viewを DataGrid2 に表示
@@ -149,13 +150,16 @@ namespace WindowsApplication1 {
                       .CreateChildView(pub_id_Rel);
             DataGrid2.DataSource = dataV;
             currentRow = rownum;
+            currentPub = DataSet11.Tables["publishers"].DefaultView[rownum].Row;
         }
         
-        //'DataGrid1のカレントセルが変われば、
+        //'DataGrid1のカレントセルか、その行の出版社が変われば（並べ替えなど）、
         //'DataGrid2に対応する子供（Title）Viewを表示
         private void Grid_CurrentCellChanged(object sender, EventArgs e)
         {
-            if (currentRow != DataGrid1.CurrentCell.RowNumber)
+            DataView pubs = DataSet11.Tables["publishers"].DefaultView;
+            if (currentRow != DataGrid1.CurrentCell.RowNumber
+                || (currentRow < pubs.Count && pubs[currentRow].Row != currentPub))
                 DataGrid2_Disp(DataGrid1.CurrentCell.RowNumber);
         }
 

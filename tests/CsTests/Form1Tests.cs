@@ -58,6 +58,9 @@ public class Form1Tests : IDisposable {
         Assert.Equal(new[] { "PS2091" }, Titles());
         Grid("DataGrid1").CurrentCell = new DataGridCell(0, 0);
         Assert.Equal(new[] { "BU1032", "BU1111" }, Titles());
+        // Sorting by name puts Brave New Books at the current row.
+        ((DataTable)Grid("DataGrid1").DataSource).DefaultView.Sort = "pub_name";
+        Assert.Equal(new[] { "PC8888" }, Titles());
     }
 
     [Fact]
