@@ -22,17 +22,16 @@ Public Class Form1
         ' Doubling single quotes keeps an apostrophe in the name from ending the filter literal,
         ' and brackets around * % [ ] make them plain characters, not a pattern;
         ' empty input yields Like '%', matching every row.
-        Dim dataView As New DataView(
+        Dim view As New DataView(
             DataSet11.Tables("publishers"),
             "pub_name Like '" & Replace(System.Text.RegularExpressions.Regex.Replace(Trim(txtFind.Text), "[*%[\]]", "[$0]"), "'", "''") & "%'",
             "pub_name",
             DataViewRowState.CurrentRows)
-        Dim view As DataView = dataView
         view.AllowDelete = True
         view.AllowEdit = True
         view.AllowNew = True
 
-        DataGrid1.DataSource = dataView
+        DataGrid1.DataSource = view
     End Sub
 
     Private Sub btnWriteFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnWriteFile.Click
