@@ -143,9 +143,7 @@ namespace WindowsApplication1 {
         {
             if (rownum < 0 || rownum >= DataSet11.Tables["publishers"].DefaultView.Count)
                 return;
-            DataView dataV = new DataView();
-
-            dataV = DataSet11.Tables["publishers"]
+            DataView dataV = DataSet11.Tables["publishers"]
                       .DefaultView[rownum]
                       .CreateChildView(pub_id_Rel);
             DataGrid2.DataSource = dataV;
